@@ -60,9 +60,9 @@ Partial Public MustInherit Class Editmarquee
                 Label1.Text = strDesc.ToString
                 'Load the Settings from the Settings Collection.
                 If ModuleId > 0 Then
-                    ' The title is stored HTML-encoded by cmdUpdate_Click and is loaded back
-                    ' exactly as stored.
-                    txtTitle.Text = CType(Settings("Title"), System.String)
+                    ' The title is stored HTML-encoded by cmdUpdate_Click, so it is decoded
+                    ' here to show it as it was typed.
+                    txtTitle.Text = Server.HtmlDecode(CType(Settings("Title"), System.String))
 
                     ' A missing setting comes back as Nothing, which VB compares equal to "",
                     ' so new modules fall through to the first list item.

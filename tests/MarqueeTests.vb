@@ -17,7 +17,7 @@ Public Class MarqueeTests
     ''' <summary>What a browser posts of the page's form: its inputs, ticked boxes and chosen options.</summary>
     Private Shared Function Fields(ByVal html As String) As Dictionary(Of String, String)
         Dim result As New Dictionary(Of String, String)
-        For Each input As Match In Regex.Matches(html, "<input ([^>]*)>")
+        For Each input As Match In Regex.Matches(html, "<input ((?:[^>""]|""[^""]*"")*)>")
             Dim attrs = Regex.Matches(input.Groups(1).Value, "(\w+)=""([^""]*)""").ToDictionary(Function(a) a.Groups(1).Value, Function(a) WebUtility.HtmlDecode(a.Groups(2).Value))
             If attrs("type") <> "checkbox" Then
                 result(attrs("name")) = If(attrs.GetValueOrDefault("value"), "")
@@ -61,5 +61,68 @@ Public Class MarqueeTests
         Dim link = Regex.Match(GetPage("Default.aspx?mid=" & mid), "<a href=""([^""]+)"">Edit Marquee</a>")
         Assert.Equal("/Default.aspx?mid=" & mid & "&ctl=Edit", WebUtility.HtmlDecode(link.Groups(1).Value))
         Assert.Contains("id=""ctr" & mid & "_txtTitle""", GetPage(WebUtility.HtmlDecode(link.Groups(1).Value)))
+    End Sub
+
+    <Fact>
+    Public Sub EditScreenOpensWithDefaults()
+        Dim mid = NewModule()
+        Dim html = GetPage("Default.aspx?mid=" & mid & "&ctl=Edit")
+        Dim form = Fields(html)
+        Dim ctr = "ctr" & mid & "$"
+        Assert.Equal("left", form(ctr & "cboDirect"))
+        Assert.Equal("scroll", form(ctr & "cboBehavior"))
+        Assert.Equal("80", form(ctr & "txtSpeed"))
+        Assert.Equal("Arial", form(ctr & "txtFont"))
+        Assert.Equal("", form(ctr & "txtTitle"))
+        Assert.Contains("Fenlatec Marquee Light Module", html)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateSavesSettingsAndShowsMarquee()
+        Dim mid = NewModule()
+        Dim url = "Default.aspx?mid=" & mid & "&ctl=Edit"
+        Dim ctr = "ctr" & mid & "$"
+        Dim typed As New Dictionary(Of String, String) From {
+            {ctr & "txtTitle", "Fish & Chips <b>"}, {ctr & "cboDirect", "up"}, {ctr & "cboBehavior", "alternate"},
+            {ctr & "txtSpeed", "5"}, {ctr & "txtHeight", "40"}, {ctr & "txtWidth", "50%"}, {ctr & "txtFont", "Verdana"},
+            {ctr & "txtFontSize", "12px"}, {ctr & "txtFontColor", "red"}, {ctr & "txtbgColor1", "yellow"},
+            {ctr & "ChkItalic", "on"}, {ctr & "ChkBold", Nothing}}
+        Dim marquee = "<marquee = """" Direction=""up"" Behavior=""alternate"" scrolldelay=""5"" height=""40"" width=""50%"" Style="" font-family:Verdana; font-size:12px; Color:red; font-style:Italic; font-weight:"" bgColor=""yellow"" scrolldelay=""5"">Fish &amp; Chips &lt;b&gt;</marquee>"
+        AssertBackOnPage(Click(url, GetPage(url), "cmdUpdate", typed), mid)
+        Assert.Contains(marquee, GetPage("Default.aspx?mid=" & mid))
+
+        ' The reopened form shows what was typed; Update without a change keeps the same marquee.
+        Dim html = GetPage(url)
+        Dim form = Fields(html)
+        For Each box In typed
+            Assert.Equal(box.Value, form.GetValueOrDefault(box.Key))
+        Next
+        AssertBackOnPage(Click(url, html, "cmdUpdate", New Dictionary(Of String, String)), mid)
+        Assert.Contains(marquee, GetPage("Default.aspx?mid=" & mid))
+    End Sub
+
+    <Fact>
+    Public Sub InvalidHeightOrWidthSavesNothing()
+        Dim mid = NewModule()
+        Dim url = "Default.aspx?mid=" & mid & "&ctl=Edit"
+        Dim ctr = "ctr" & mid & "$"
+        For Each bad In {({"abc", "", "Height must be a whole number."}), ({"0", "", "Height must be greater than 0."}), ({"", "12px", "Width must be a whole number, or a whole number followed by %."})}
+            Dim response = Click(url, GetPage(url), "cmdUpdate", New Dictionary(Of String, String) From {
+                {ctr & "txtTitle", "Kept"}, {ctr & "txtHeight", bad(0)}, {ctr & "txtWidth", bad(1)}})
+            Assert.Equal(HttpStatusCode.OK, response.StatusCode)
+            Dim html = response.Content.ReadAsStringAsync().Result
+            Assert.Contains(bad(2), html)
+            Assert.Equal("Kept", Fields(html)(ctr & "txtTitle"))
+        Next
+        Assert.DoesNotContain("<marquee", GetPage("Default.aspx?mid=" & mid))
+    End Sub
+
+    <Fact>
+    Public Sub CancelSavesNothing()
+        Dim mid = NewModule()
+        Dim url = "Default.aspx?mid=" & mid & "&ctl=Edit"
+        AssertBackOnPage(Click(url, GetPage(url), "cmdCancel", New Dictionary(Of String, String) From {
+            {"ctr" & mid & "$txtTitle", "Not saved"}, {"ctr" & mid & "$txtHeight", "abc"}}), mid)
+        Assert.DoesNotContain("<marquee", GetPage("Default.aspx?mid=" & mid))
     End Sub
 End Class
