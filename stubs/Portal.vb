@@ -14,7 +14,6 @@ Namespace Services.Exceptions
     Public Module Exceptions
         ''' <summary>Shows the error in place of the module.</summary>
         Public Sub ProcessModuleLoadException(ByVal ctrl As Control, ByVal exc As Exception)
-            If TypeOf exc Is ThreadAbortException Then Return ' Response.Redirect ending the request
             ctrl.Controls.Clear()
             ctrl.Controls.Add(New LiteralControl("<div class=""error"">" & HttpUtility.HtmlEncode(exc.Message) & "</div>"))
         End Sub
