@@ -48,18 +48,17 @@ Namespace Entities.Modules
     Public Class ModuleController
         Private Shared ReadOnly store As New Dictionary(Of Integer, Hashtable)
 
-        ''' <summary>A copy of module moduleId's saved settings.</summary>
+        ''' <summary>Module moduleId's saved settings (a Hashtable may be read while one thread writes it).</summary>
         Friend Shared Function GetSettings(ByVal moduleId As Integer) As Hashtable
             SyncLock store
-                If store.ContainsKey(moduleId) Then Return New Hashtable(store(moduleId))
-                Return New Hashtable
+                If Not store.ContainsKey(moduleId) Then store(moduleId) = New Hashtable
+                Return store(moduleId)
             End SyncLock
         End Function
 
         Public Sub UpdateModuleSetting(ByVal moduleId As Integer, ByVal name As String, ByVal value As String)
             SyncLock store
-                If Not store.ContainsKey(moduleId) Then store(moduleId) = New Hashtable
-                store(moduleId)(name) = value
+                GetSettings(moduleId)(name) = value
             End SyncLock
         End Sub
     End Class
