@@ -8,6 +8,14 @@ Public Class MarqueeTests
         Return Random.Shared.Next(2, Integer.MaxValue)
     End Function
 
+    Private Shared Function PageUrl(ByVal mid As Integer) As String
+        Return "Default.aspx?mid=" & mid
+    End Function
+
+    Private Shared Function EditUrl(ByVal mid As Integer) As String
+        Return PageUrl(mid) & "&ctl=Edit"
+    End Function
+
     Private Shared Function GetPage(ByVal url As String) As String
         Dim response = Client.GetAsync(url).Result
         Assert.Equal(HttpStatusCode.OK, response.StatusCode)
@@ -44,13 +52,13 @@ Public Class MarqueeTests
 
     Private Shared Sub AssertBackOnPage(ByVal response As HttpResponseMessage, ByVal mid As Integer)
         Assert.Equal(HttpStatusCode.Found, response.StatusCode)
-        Assert.EndsWith("/Default.aspx?mid=" & mid, response.Headers.Location.ToString())
+        Assert.EndsWith("/" & PageUrl(mid), response.Headers.Location.ToString())
     End Sub
 
     <Fact>
     Public Sub NewModuleShowsNoMarquee()
         Dim mid = NewModule()
-        Dim page = GetPage("Default.aspx?mid=" & mid)
+        Dim page = GetPage(PageUrl(mid))
         Assert.Contains("<span id=""ctr" & mid & "_lblMarquee""></span>", page)
         Assert.DoesNotContain("<marquee", page)
     End Sub
@@ -58,15 +66,15 @@ Public Class MarqueeTests
     <Fact>
     Public Sub EditActionOpensEditControl()
         Dim mid = NewModule()
-        Dim link = Regex.Match(GetPage("Default.aspx?mid=" & mid), "<a href=""([^""]+)"">Edit Marquee</a>")
-        Assert.Equal("/Default.aspx?mid=" & mid & "&ctl=Edit", WebUtility.HtmlDecode(link.Groups(1).Value))
+        Dim link = Regex.Match(GetPage(PageUrl(mid)), "<a href=""([^""]+)"">Edit Marquee</a>")
+        Assert.Equal("/" & EditUrl(mid), WebUtility.HtmlDecode(link.Groups(1).Value))
         Assert.Contains("id=""ctr" & mid & "_txtTitle""", GetPage(WebUtility.HtmlDecode(link.Groups(1).Value)))
     End Sub
 
     <Fact>
     Public Sub EditScreenOpensWithDefaults()
         Dim mid = NewModule()
-        Dim html = GetPage("Default.aspx?mid=" & mid & "&ctl=Edit")
+        Dim html = GetPage(EditUrl(mid))
         Dim form = Fields(html)
         Dim ctr = "ctr" & mid & "$"
         Assert.Equal("left", form(ctr & "cboDirect"))
@@ -80,7 +88,7 @@ Public Class MarqueeTests
     <Fact>
     Public Sub UpdateSavesSettingsAndShowsMarquee()
         Dim mid = NewModule()
-        Dim url = "Default.aspx?mid=" & mid & "&ctl=Edit"
+        Dim url = EditUrl(mid)
         Dim ctr = "ctr" & mid & "$"
         Dim typed As New Dictionary(Of String, String) From {
             {ctr & "txtTitle", "Fish & Chips <b>"}, {ctr & "cboDirect", "up"}, {ctr & "cboBehavior", "alternate"},
@@ -89,7 +97,7 @@ Public Class MarqueeTests
             {ctr & "ChkItalic", "on"}, {ctr & "ChkBold", Nothing}}
         Dim marquee = "<marquee = """" Direction=""up"" Behavior=""alternate"" scrolldelay=""5"" height=""40"" width=""50%"" Style="" font-family:Verdana; font-size:12px; Color:red; font-style:Italic; font-weight:"" bgColor=""yellow"" scrolldelay=""5"">Fish &amp; Chips &lt;b&gt;</marquee>"
         AssertBackOnPage(Click(url, GetPage(url), "cmdUpdate", typed), mid)
-        Assert.Contains(marquee, GetPage("Default.aspx?mid=" & mid))
+        Assert.Contains(marquee, GetPage(PageUrl(mid)))
 
         ' The reopened form shows what was typed; Update without a change keeps the same marquee.
         Dim html = GetPage(url)
@@ -98,13 +106,13 @@ Public Class MarqueeTests
             Assert.Equal(box.Value, form.GetValueOrDefault(box.Key))
         Next
         AssertBackOnPage(Click(url, html, "cmdUpdate", New Dictionary(Of String, String)), mid)
-        Assert.Contains(marquee, GetPage("Default.aspx?mid=" & mid))
+        Assert.Contains(marquee, GetPage(PageUrl(mid)))
     End Sub
 
     <Fact>
     Public Sub InvalidHeightOrWidthSavesNothing()
         Dim mid = NewModule()
-        Dim url = "Default.aspx?mid=" & mid & "&ctl=Edit"
+        Dim url = EditUrl(mid)
         Dim ctr = "ctr" & mid & "$"
         For Each bad In {({"abc", "", "Height must be a whole number."}), ({"0", "", "Height must be greater than 0."}), ({"", "12px", "Width must be a whole number, or a whole number followed by %."})}
             Dim response = Click(url, GetPage(url), "cmdUpdate", New Dictionary(Of String, String) From {
@@ -114,15 +122,15 @@ Public Class MarqueeTests
             Assert.Contains(bad(2), html)
             Assert.Equal("Kept", Fields(html)(ctr & "txtTitle"))
         Next
-        Assert.DoesNotContain("<marquee", GetPage("Default.aspx?mid=" & mid))
+        Assert.DoesNotContain("<marquee", GetPage(PageUrl(mid)))
     End Sub
 
     <Fact>
     Public Sub CancelSavesNothing()
         Dim mid = NewModule()
-        Dim url = "Default.aspx?mid=" & mid & "&ctl=Edit"
+        Dim url = EditUrl(mid)
         AssertBackOnPage(Click(url, GetPage(url), "cmdCancel", New Dictionary(Of String, String) From {
             {"ctr" & mid & "$txtTitle", "Not saved"}, {"ctr" & mid & "$txtHeight", "abc"}}), mid)
-        Assert.DoesNotContain("<marquee", GetPage("Default.aspx?mid=" & mid))
+        Assert.DoesNotContain("<marquee", GetPage(PageUrl(mid)))
     End Sub
 End Class
