@@ -26,53 +26,53 @@ Partial Public MustInherit Class marquee
 		' A module with no title renders nothing, and the label stays empty.
 		If CType(Settings("Title"), System.String) <> "" Then
 
-			Dim str1 As New StringBuilder
+			Dim marqueeHtml As New StringBuilder
 			' Each Append that begins with a quote closes the previous attribute value. With
 			' Direct "left", Behavior "scroll" and Speed "80", this gives Direction="left"
 			' Behavior="scroll" scrolldelay="80". New attributes must follow the same pattern.
-			str1.Append("<marquee = """)
-			str1.Append(""" Direction=""")
-			str1.Append(GetAttributeSetting("Direct"))
-			str1.Append(""" Behavior=""")
-			str1.Append(GetAttributeSetting("Behavior"))
-			str1.Append(""" scrolldelay=""")
-			str1.Append(GetAttributeSetting("Speed"))
+			marqueeHtml.Append("<marquee = """)
+			marqueeHtml.Append(""" Direction=""")
+			marqueeHtml.Append(GetAttributeSetting("Direct"))
+			marqueeHtml.Append(""" Behavior=""")
+			marqueeHtml.Append(GetAttributeSetting("Behavior"))
+			marqueeHtml.Append(""" scrolldelay=""")
+			marqueeHtml.Append(GetAttributeSetting("Speed"))
 
 			' Height and width are written only when set; otherwise the browser's default size
 			' applies.
 			If CType(Settings("height"), System.String) <> "" Then
-				str1.Append(""" height=""")
-				str1.Append(GetAttributeSetting("height"))
+				marqueeHtml.Append(""" height=""")
+				marqueeHtml.Append(GetAttributeSetting("height"))
 			End If
 			If CType(Settings("width"), System.String) <> "" Then
-				str1.Append(""" width=""")
-				str1.Append(GetAttributeSetting("width"))
+				marqueeHtml.Append(""" width=""")
+				marqueeHtml.Append(GetAttributeSetting("width"))
 			End If
 			' With Arial, 12px, red, Italic and Bold, this gives " font-family:Arial;
 			' font-size:12px; Color:red; font-style:Italic; font-weight:Bold". An unticked box
 			' leaves an empty value.
-			str1.Append(""" Style=""")
-			str1.Append(" font-family:")
-			str1.Append(GetAttributeSetting("FontName"))
-			str1.Append("; font-size:")
-			str1.Append(GetAttributeSetting("FontSize"))
-			str1.Append("; Color:")
-			str1.Append(GetAttributeSetting("FontColor"))
-			str1.Append("; font-style:")
-			str1.Append(GetAttributeSetting("Italic"))
-			str1.Append("; font-weight:")
-			str1.Append(GetAttributeSetting("Bold"))
+			marqueeHtml.Append(""" Style=""")
+			marqueeHtml.Append(" font-family:")
+			marqueeHtml.Append(GetAttributeSetting("FontName"))
+			marqueeHtml.Append("; font-size:")
+			marqueeHtml.Append(GetAttributeSetting("FontSize"))
+			marqueeHtml.Append("; Color:")
+			marqueeHtml.Append(GetAttributeSetting("FontColor"))
+			marqueeHtml.Append("; font-style:")
+			marqueeHtml.Append(GetAttributeSetting("Italic"))
+			marqueeHtml.Append("; font-weight:")
+			marqueeHtml.Append(GetAttributeSetting("Bold"))
 
-			str1.Append(""" bgColor=""")
-			str1.Append(GetAttributeSetting("BackColor"))
-			str1.Append(""" scrolldelay=""")
-			str1.Append(GetAttributeSetting("Speed"))
-			str1.Append(""">")
+			marqueeHtml.Append(""" bgColor=""")
+			marqueeHtml.Append(GetAttributeSetting("BackColor"))
+			marqueeHtml.Append(""" scrolldelay=""")
+			marqueeHtml.Append(GetAttributeSetting("Speed"))
+			marqueeHtml.Append(""">")
 			' This is not encoded here because the edit screen stores the title already
 			' encoded.
-			str1.Append(CType(Settings("Title"), System.String))
-			str1.Append("</marquee>")
-			Me.lblMarquee.Text = str1.ToString()
+			marqueeHtml.Append(CType(Settings("Title"), System.String))
+			marqueeHtml.Append("</marquee>")
+			Me.lblMarquee.Text = marqueeHtml.ToString()
 
 		End If
 
