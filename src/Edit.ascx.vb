@@ -7,7 +7,6 @@ Imports DotNetNuke.Services.Localization
 Imports DotNetNuke.Common
 Imports DotNetNuke.Common.Utilities
 Imports DotNetNuke.Entities
-Imports System.Text
 Imports System.Web.UI.WebControls
 
 Partial Public MustInherit Class Editmarquee
@@ -54,10 +53,7 @@ Partial Public MustInherit Class Editmarquee
             ' Settings are loaded only on the first request, so a postback (e.g. a failed
             ' validation) keeps what the editor typed instead of reverting it.
             If Not Page.IsPostBack Then
-                Dim strDesc As StringBuilder
-                strDesc = New StringBuilder
-                strDesc.Append("<br><p align='center' style='font-family: Tahoma; font-size: 11px;font-weight: bold' >Fenlatec Marquee Light Module  ver 01.00.00 <br>Powerd By <a target='_blank' href='http://www.Fenlatec.example'>Fenlatec</a></p>")
-                Label1.Text = strDesc.ToString
+                Label1.Text = "<br><p align='center' style='font-family: Tahoma; font-size: 11px;font-weight: bold' >Fenlatec Marquee Light Module  ver 01.00.00 <br>Powerd By <a target='_blank' href='http://www.Fenlatec.example'>Fenlatec</a></p>"
                 'Load the Settings from the Settings Collection.
                 If ModuleId > 0 Then
                     ' The title is stored HTML-encoded by cmdUpdate_Click, so it is decoded
