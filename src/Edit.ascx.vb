@@ -148,8 +148,8 @@ Partial Public MustInherit Class Editmarquee
                 ' without encoding it again.
                 objModules.UpdateModuleSetting(ModuleId, "Title", Server.HtmlEncode(txtTitle.Text))
                 ' Value is saved here, while Page_Load restores by Text.
-                objModules.UpdateModuleSetting(ModuleId, "Direct", cboDirect.SelectedItem.Value())
-                objModules.UpdateModuleSetting(ModuleId, "Behavior", cboBehavior.SelectedItem.Value())
+                objModules.UpdateModuleSetting(ModuleId, "Direct", cboDirect.SelectedItem.Value)
+                objModules.UpdateModuleSetting(ModuleId, "Behavior", cboBehavior.SelectedItem.Value)
                 objModules.UpdateModuleSetting(ModuleId, "Speed", txtSpeed.Text)
                 objModules.UpdateModuleSetting(ModuleId, "height", txtHeight.Text)
                 objModules.UpdateModuleSetting(ModuleId, "width", txtWidth.Text)
